@@ -166,6 +166,7 @@ Public Class frm_Updater
                     End If
 
                     ' Extract the file
+                    Directory.CreateDirectory(Path.GetDirectoryName(fullPath))
                     entry.ExtractToFile(fullPath, True)
 
                     'Adjust progress bar
