@@ -1,6 +1,3 @@
-Imports System.Configuration
-Imports System.IO
-
 'The values frm_Updater reads: the program it updates, where the update comes from and where it goes
 Public Module UpdateSettings
     Public Const ProgramName As String = "FareScanner"

@@ -1,7 +1,5 @@
 'Stand-in for Windows Script Host's WScript.Shell: only what the updater calls.
 'A shortcut is saved as a small text file that names its target and working folder.
-Imports System.IO
-Imports System.Runtime.InteropServices
 
 <ProgId("WScript.Shell")>
 Public Class WshShell
@@ -11,7 +9,7 @@ Public Class WshShell
 End Class
 
 Public Class WshShortcut
-    Public FullName As String
+    Friend FullName As String
     Public TargetPath As String
     Public WorkingDirectory As String
 
