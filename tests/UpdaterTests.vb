@@ -3,17 +3,17 @@
 Public Class UpdaterTests
     Private Shared ReadOnly Built As String = New DirectoryInfo(AppContext.BaseDirectory).Parent.Name
     Private Shared ReadOnly RepoRoot As String = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "../../../.."))
-    Private Shared ReadOnly StandIn As String = Path.Combine(RepoRoot, "stubs/FareScanner/bin", Built, "net48/FareScanner.exe")
+    Private Shared ReadOnly StandIn As Byte() = File.ReadAllBytes(Path.Combine(RepoRoot, "stubs/FareScanner/bin", Built, "net48/FareScanner.exe"))
 
     <Theory>
     <InlineData("0")>
     <InlineData("2")>
     Public Sub WholeUpdateInstallsMakesShortcutCleansUpAndStartsProgram(appLaunch As String)
-        Using run As New UpdaterRun(appLaunch, 200, MakeZip(("FareScanner.exe", File.ReadAllBytes(StandIn)), ("data/fares.txt", {65})))
+        Using run As New UpdaterRun(appLaunch, 200, MakeZip(("FareScanner.exe", StandIn), ("data/fares.txt", {65})))
             run.PlaceStaleFiles()
             run.Start()
             Assert.True(run.Updater.WaitForExit(60000))
-            Assert.Equal(File.ReadAllBytes(StandIn), File.ReadAllBytes(run.InstalledExe))
+            Assert.Equal(StandIn, File.ReadAllBytes(run.InstalledExe))
             Assert.Equal("A", File.ReadAllText(Path.Combine(run.Install, "data/fares.txt")))
             Assert.Equal({"TargetPath=" & run.InstalledExe, "WorkingDirectory=" & run.Install}, File.ReadAllLines(run.Shortcut))
             Assert.False(Directory.Exists(run.DownloadFolder))
@@ -23,7 +23,7 @@ Public Class UpdaterTests
 
     <Fact>
     Public Sub AppLaunchOneSaysInstalledAndClosesAfterOkWithoutStartingProgram()
-        Using run As New UpdaterRun("1", 200, MakeZip(("FareScanner.exe", File.ReadAllBytes(StandIn))))
+        Using run As New UpdaterRun("1", 200, MakeZip(("FareScanner.exe", StandIn)))
             run.Start()
             Assert.Equal(0, run.XDoTool("search --sync --name ^FareScanner$ windowfocus --sync %1 key Return"))
             Assert.True(run.Updater.WaitForExit(20000))
@@ -46,7 +46,7 @@ Public Class UpdaterTests
 
     <Fact>
     Public Sub ZipEntryOutsideInstallFolderIsRefusedAndUpdateStops()
-        Using run As New UpdaterRun("0", 200, MakeZip(("../outside.txt", {65}), ("FareScanner.exe", File.ReadAllBytes(StandIn))))
+        Using run As New UpdaterRun("0", 200, MakeZip(("../outside.txt", {65}), ("FareScanner.exe", StandIn)))
             run.Start()
             run.Updater.WaitForExit(20000)
             Assert.False(File.Exists(Path.Combine(run.Install, "../outside.txt")))
