@@ -31,31 +31,11 @@ Public Class frm_Updater
         status_overall_lbl.Text = "Status: Attempting Connection..."
 
         Dim zipFilePathCheck As String = DownloadLocation & ZipFileName
-        Dim extractPathCheck As String = InstallLocation & InstallName & ".exe"
-        Dim shortcutPath As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), InstallName & ".lnk")
 
         If System.IO.File.Exists(zipFilePathCheck) = True Then
             Try
                 'Remove update
                 My.Computer.FileSystem.DeleteFile(DownloadLocation & ZipFileName)
-            Catch ex As Exception
-                MsgBox("Error....Please Try Again Later.")
-            End Try
-        End If
-
-        If System.IO.File.Exists(extractPathCheck) = True Then
-            Try
-                'Remove update
-                My.Computer.FileSystem.DeleteFile(extractPathCheck)
-            Catch ex As Exception
-                MsgBox("Error....Please Try Again Later.")
-            End Try
-        End If
-
-        If System.IO.File.Exists(shortcutPath) = True Then
-            Try
-                'Remove update
-                My.Computer.FileSystem.DeleteFile(shortcutPath)
             Catch ex As Exception
                 MsgBox("Error....Please Try Again Later.")
             End Try
@@ -143,6 +123,28 @@ Public Class frm_Updater
 
     Private Sub UnzipFile(zipPath As String, extractPath As String)
         Using archive As ZipArchive = ZipFile.OpenRead(zipPath)
+            'The update opened as a zip, so the old program and its shortcut can go
+            Dim extractPathCheck As String = InstallLocation & InstallName & ".exe"
+            Dim shortcutPath As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), InstallName & ".lnk")
+
+            If System.IO.File.Exists(extractPathCheck) = True Then
+                Try
+                    'Remove update
+                    My.Computer.FileSystem.DeleteFile(extractPathCheck)
+                Catch ex As Exception
+                    MsgBox("Error....Please Try Again Later.")
+                End Try
+            End If
+
+            If System.IO.File.Exists(shortcutPath) = True Then
+                Try
+                    'Remove update
+                    My.Computer.FileSystem.DeleteFile(shortcutPath)
+                Catch ex As Exception
+                    MsgBox("Error....Please Try Again Later.")
+                End Try
+            End If
+
             'Get total number of files in zip file
             Dim totalFiles As Integer = archive.Entries.Count
             Dim extractedFiles As Integer = 0

@@ -33,14 +33,26 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub FailedDownloadRemovesOldProgramAndShortcutInstallsNothingAndStaysOpen()
+    Public Sub FailedDownloadKeepsOldProgramAndShortcutAndStaysOpen()
         Using run As New UpdaterRun("0", 404, {})
             run.PlaceStaleFiles()
             run.Start()
             Assert.True(run.Answered.Wait(30000))
             Assert.False(run.Updater.WaitForExit(4000))
-            Assert.False(File.Exists(run.InstalledExe))
-            Assert.False(File.Exists(run.Shortcut))
+            Assert.Equal("stale", File.ReadAllText(run.InstalledExe))
+            Assert.Equal("stale", File.ReadAllText(run.Shortcut))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DownloadThatIsNotAZipKeepsOldProgramAndShortcut()
+        Using run As New UpdaterRun("0", 200, {65})
+            run.PlaceStaleFiles()
+            run.Start()
+            Assert.True(run.Answered.Wait(30000))
+            run.Updater.WaitForExit(4000)
+            Assert.Equal("stale", File.ReadAllText(run.InstalledExe))
+            Assert.Equal("stale", File.ReadAllText(run.Shortcut))
         End Using
     End Sub
 
