@@ -25,9 +25,9 @@ Public Class frm_Updater
 
         status_current_lbl.Text = ""
 
-        ProgressBar_Current.Minimum = 0
-        ProgressBar_Current.Maximum = 100
-        ProgressBar_Current.Value = 3
+        ProgressBar_Overall.Minimum = 0
+        ProgressBar_Overall.Maximum = 100
+        ProgressBar_Overall.Value = 3
         status_overall_lbl.Text = "Status: Attempting Connection..."
 
         Dim zipFilePathCheck As String = DownloadLocation & ZipFileName
