@@ -174,8 +174,8 @@ Public Class frm_Updater
                     'Adjust progress bar
                     extractedFiles += 1
                     ' Update the progress bar
-                    Dim progressPercentage As Integer = CInt((CDbl(extractedFiles) / CDbl(totalFiles)) * 100)
-                    ProgressBar_Current.Value = (CInt(progressPercentage))
+                    Dim progressPercentage As Integer = CInt(extractedFiles / totalFiles * 100)
+                    ProgressBar_Current.Value = progressPercentage
 
                 End If
             Next
@@ -329,7 +329,7 @@ Public Class frm_Updater
                 processStartInfo.Verb = "runas" ' This verb specifies that the process should run with elevated privileges
 
                 ' Start the process
-                Dim process As Process = Process.Start(processStartInfo)
+                Process.Start(processStartInfo)
             Catch ex As System.ComponentModel.Win32Exception
                 ' Handle cases where the process doesn't start (e.g., user cancels the UAC prompt)
                 MessageBox.Show("The process requires elevated permissions to run. Access was denied or canceled.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
