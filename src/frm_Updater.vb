@@ -49,24 +49,20 @@ Public Class frm_Updater
         'Stop timer1 action
         T_Step1.Stop()
 
-        'Setup Location
-        Dim directoryPath As String = DownloadLocation
-
-        If Not System.IO.Directory.Exists(directoryPath) Then
+        If Not System.IO.Directory.Exists(DownloadLocation) Then
             ' Create the directory if it does not exist
             Try
-                System.IO.Directory.CreateDirectory(directoryPath)
+                System.IO.Directory.CreateDirectory(DownloadLocation)
             Catch ex As Exception
 
             End Try
         End If
 
-        'Download location and file paths
-        Dim downloadURI As String = DownloadURL
+        'Download file path
         Dim destinationPath As String = DownloadLocation & ZipFileName
 
         'Download file
-        client.DownloadFileAsync(New Uri(downloadURI), destinationPath)
+        client.DownloadFileAsync(New Uri(DownloadURL), destinationPath)
 
         'Adjust progress bar
         ProgressBar_Overall.Value = 25
@@ -255,13 +251,10 @@ Public Class frm_Updater
     Private Sub T_Step4_Tick(sender As Object, e As EventArgs) Handles T_Step4.Tick
         T_Step4.Stop()
 
-        'Setup Location
-        Dim directoryPath As String = DownloadLocation
-
-        If System.IO.Directory.Exists(directoryPath) Then
+        If System.IO.Directory.Exists(DownloadLocation) Then
             ' Delete the directory
             Try
-                System.IO.Directory.Delete(directoryPath, True)
+                System.IO.Directory.Delete(DownloadLocation, True)
             Catch ex As Exception
 
             End Try
